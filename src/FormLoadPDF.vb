@@ -71,7 +71,7 @@ Public Class FormLoadPDF
             dlg.Filter = "PDFファイル(*.pdf)|*.pdf"
             dlg.FilterIndex = 1
             dlg.Title = "PDFファイルを選択してください"
-            If (dlg.ShowDialog() = Windows.Forms.DialogResult.OK) Then
+            If (dlg.ShowDialog() = System.Windows.Forms.DialogResult.OK) Then
                 textPDFName.Text = dlg.FileName
             End If
 

@@ -849,9 +849,9 @@ Public Class FormMain
             ' The text is measured at FontSize * _textRate only, which gives the life size. The
             ' display size is derived by multiplying by _dispRate, and AnnotationPaint draws at
             ' FontSize * _dispRate * _textRate to match.
-            fnt = New Font(ffamily, item.FontSize * _textRate, fstyle)
+            fnt = New Font(ffamily, CSng(item.FontSize * _textRate), fstyle)
         Else
-            fnt = New Font(item.FontFamily, item.FontSize * _textRate, fstyle)
+            fnt = New Font(item.FontFamily, CSng(item.FontSize * _textRate), fstyle)
         End If
 
         Dim sz As Size = System.Windows.Forms.TextRenderer.MeasureText(gr, item.Text, fnt)
@@ -1052,9 +1052,9 @@ Public Class FormMain
                     Dim ffamily As FontFamily = GetFontFamily(itemText.FontFamily)
                     Dim fnt As Font = Nothing
                     If ffamily IsNot Nothing Then
-                        fnt = New Font(ffamily, itemText.FontSize * _dispRate * _textRate, fstyle)
+                        fnt = New Font(ffamily, CSng(itemText.FontSize * _dispRate * _textRate), fstyle)
                     Else
-                        fnt = New Font(itemText.FontFamily, itemText.FontSize * _dispRate * _textRate, fstyle)
+                        fnt = New Font(itemText.FontFamily, CSng(itemText.FontSize * _dispRate * _textRate), fstyle)
                     End If
 
                     Dim flag As System.Windows.Forms.TextFormatFlags = System.Windows.Forms.TextFormatFlags.Default

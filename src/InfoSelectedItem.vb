@@ -5,5 +5,5 @@ Imports System.Drawing.Drawing2D
 ''' </summary>
 Public Class InfoSelectedItem
     Public AnnotationType As EnumAnnotationType = EnumAnnotationType.None
-    Public Index As Integer = 0
+    Public Property Index As Integer = 0
 End Class

@@ -70,10 +70,9 @@ Public Class PDFSharpUtil
         If Not infoSec Is Nothing Then
             Dim setting As PdfSecuritySettings = outPdf.SecuritySettings()
             ' Both passwords and all permission flags apply only together with 128-bit encryption.
-            setting.DocumentSecurityLevel = PdfDocumentSecurityLevel.Encrypted128Bit
+            outPdf.SecurityHandler.SetEncryption(PdfDefaultEncryption.V2With128Bits)
             setting.UserPassword = infoSec.UserPassword
             setting.OwnerPassword = infoSec.OwnerPassword
-            setting.PermitAccessibilityExtractContent = infoSec.IsAccessibility
             setting.PermitAnnotations = infoSec.IsAnntation
             setting.PermitExtractContent = infoSec.IsExtractContent
             setting.PermitFormsFill = infoSec.IsForms
@@ -121,19 +120,19 @@ Public Class PDFSharpUtil
                     ' Unrotated text is drawn as PDF text. Rotated text cannot be turned here, so
                     ' it is rendered to a bitmap and rotated like an image.
                     If flipType = RotateFlipType.RotateNoneFlipNone Then
-                        Dim style As XFontStyle = 0
+                        Dim style As XFontStyleEx = 0
                         Select Case textImage.FontStyle
                             Case EnumFontStyle.Normal
-                                style = XFontStyle.Regular
+                                style = XFontStyleEx.Regular
                             Case EnumFontStyle.Bold
-                                style = XFontStyle.Bold
+                                style = XFontStyleEx.Bold
                             Case EnumFontStyle.Italic
-                                style = XFontStyle.Italic
+                                style = XFontStyleEx.Italic
                             Case EnumFontStyle.BoldItalic
-                                style = XFontStyle.Italic Or XFontStyle.Bold
+                                style = XFontStyleEx.Italic Or XFontStyleEx.Bold
                         End Select
                         If textImage.UnderLine Then
-                            style = style Or XFontStyle.Underline
+                            style = style Or XFontStyleEx.Underline
                         End If
                         Dim xf As XFont = New XFont(textImage.FontFamily, textImage.FontSize, style)
                         ' Screen pixels become points by dividing by WinResolution /
