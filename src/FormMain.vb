@@ -3,6 +3,7 @@ Imports System.Runtime.InteropServices.WindowsRuntime
 Imports Windows.Data.Pdf
 Imports Windows.Storage
 Imports Windows.Storage.Streams
+Imports BitMiracle.LibTiff.Classic
 
 Public Class FormMain
 
@@ -1287,6 +1288,44 @@ Public Class FormMain
     End Sub
 
     ''' <summary>
+    ''' Appends img to the TIFF as one 24-bit RGB page, LZW-compressed, at dpi.
+    ''' </summary>
+    Private Sub writeTiffPage(tif As Tiff, img As Image, dpi As Single)
+        Using bmp As Bitmap = New Bitmap(img.Width, img.Height, Imaging.PixelFormat.Format24bppRgb)
+            Using g As Graphics = Graphics.FromImage(bmp)
+                g.Clear(Color.White)
+                g.DrawImage(img, 0, 0, img.Width, img.Height)
+            End Using
+            tif.SetField(TiffTag.IMAGEWIDTH, bmp.Width)
+            tif.SetField(TiffTag.IMAGELENGTH, bmp.Height)
+            tif.SetField(TiffTag.SAMPLESPERPIXEL, 3)
+            tif.SetField(TiffTag.BITSPERSAMPLE, 8)
+            tif.SetField(TiffTag.PHOTOMETRIC, Photometric.RGB)
+            tif.SetField(TiffTag.PLANARCONFIG, PlanarConfig.CONTIG)
+            tif.SetField(TiffTag.COMPRESSION, Compression.LZW)
+            tif.SetField(TiffTag.ROWSPERSTRIP, tif.DefaultStripSize(0))
+            tif.SetField(TiffTag.XRESOLUTION, dpi)
+            tif.SetField(TiffTag.YRESOLUTION, dpi)
+            tif.SetField(TiffTag.RESOLUTIONUNIT, ResUnit.INCH)
+            tif.SetField(TiffTag.SUBFILETYPE, FileType.PAGE)
+            Dim data As Imaging.BitmapData = bmp.LockBits(New Rectangle(0, 0, bmp.Width, bmp.Height), Imaging.ImageLockMode.ReadOnly, Imaging.PixelFormat.Format24bppRgb)
+            Dim row(bmp.Width * 3 - 1) As Byte
+            For y As Integer = 0 To bmp.Height - 1
+                Runtime.InteropServices.Marshal.Copy(IntPtr.Add(data.Scan0, y * data.Stride), row, 0, row.Length)
+                ' GDI+ keeps BGR; TIFF wants RGB.
+                For x As Integer = 0 To row.Length - 1 Step 3
+                    Dim b As Byte = row(x)
+                    row(x) = row(x + 2)
+                    row(x + 2) = b
+                Next
+                tif.WriteScanline(row, y)
+            Next
+            bmp.UnlockBits(data)
+            tif.WriteDirectory()
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Async Sub, so callers cannot await it. After the first Await yields, the caller's Try has
     ''' already finished, and later failures reach only the Catch below. When this returns, the
     ''' previous document has already been cleared, so cancelling the password dialog leaves no
@@ -1336,56 +1375,36 @@ Public Class FormMain
                     End Using
 
                     ' The rendered page is read into memory first, so the bitmap does not hold the
-                    ' temp file open and the Save below can overwrite the same path with the TIFF.
+                    ' temp file open and the TIFF below can overwrite the same path.
                     Using bmp1 As Bitmap = New Bitmap(New MemoryStream(File.ReadAllBytes(destTiff)))
-                        ' The TIFF carries resolutionPDF as its DPI.
-                        bmp1.SetResolution(resolutionPDF, resolutionPDF)
-                        Dim encTIFF As System.Drawing.Imaging.ImageCodecInfo = _
-                            System.Drawing.Imaging.ImageCodecInfo.GetImageEncoders().First(Function(enc) enc.MimeType = "image/tiff")
-                        Dim encParams As System.Drawing.Imaging.EncoderParameters = New System.Drawing.Imaging.EncoderParameters()
-                        encParams.Param = New System.Drawing.Imaging.EncoderParameter() {
-                        New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.Compression, 2L),     'LZW
-                        New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.ColorDepth, 8L),
-                        New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.SaveFlag, 18L)       '1pageFrame開始
-                    }
-                        ' A multi-page TIFF needs three kinds of save in order: this Save with the
-                        ' MultiFrame flag (18) starts the file, each later page is appended by
-                        ' SaveAdd with FrameDimensionPage (23), and the final SaveAdd with Flush
-                        ' (20) closes it. If a step is left out or reordered,
-                        ' InfoPdfImage.LoadTiff gets an incomplete file.
-                        bmp1.Save(destTiff, encTIFF, encParams)
+                        ' One TIFF page per PDF page, in page order, each carrying resolutionPDF as
+                        ' its DPI, so InfoPdfImage.LoadTiff gets every page at its own size.
+                        Using tif As Tiff = Tiff.Open(destTiff, "w")
+                            writeTiffPage(tif, bmp1, resolutionPDF)
 
-                        ' PageCount is UInteger and page 0 is already written above, so a one-page
-                        ' file runs this loop zero times. renderOptions is reused, so its size is
-                        ' set again for every page because pages can differ in size.
-                        For pages As UInteger = 1 To pdfDoc.PageCount - 1
-                            Using pdfAddPage As PdfPage = pdfDoc.GetPage(pages)
-                                Using mstrm As MemoryStream = New MemoryStream()
-                                    Using irasm As IRandomAccessStream = mstrm.AsRandomAccessStream()
-                                        renderOptions.IsIgnoringHighContrast = True
-                                        renderOptions.DestinationWidth = pdfAddPage.Size.Width * resolutionPDF / SystemUtil.WinResolution
-                                        renderOptions.DestinationHeight = pdfAddPage.Size.Height * resolutionPDF / SystemUtil.WinResolution
-                                        Await pdfAddPage.RenderToStreamAsync(irasm, renderOptions)
-                                        Await irasm.FlushAsync()
+                            ' PageCount is UInteger and page 0 is already written above, so a one-page
+                            ' file runs this loop zero times. renderOptions is reused, so its size is
+                            ' set again for every page because pages can differ in size.
+                            For pages As UInteger = 1 To pdfDoc.PageCount - 1
+                                Using pdfAddPage As PdfPage = pdfDoc.GetPage(pages)
+                                    Using mstrm As MemoryStream = New MemoryStream()
+                                        Using irasm As IRandomAccessStream = mstrm.AsRandomAccessStream()
+                                            renderOptions.IsIgnoringHighContrast = True
+                                            renderOptions.DestinationWidth = pdfAddPage.Size.Width * resolutionPDF / SystemUtil.WinResolution
+                                            renderOptions.DestinationHeight = pdfAddPage.Size.Height * resolutionPDF / SystemUtil.WinResolution
+                                            Await pdfAddPage.RenderToStreamAsync(irasm, renderOptions)
+                                            Await irasm.FlushAsync()
 
-                                        Using ist As Stream = irasm.AsStreamForRead()
-                                            Using imageAdd As Image = Image.FromStream(ist)
-                                                encParams = New System.Drawing.Imaging.EncoderParameters()
-                                                encParams.Param = New System.Drawing.Imaging.EncoderParameter() {
-                                                New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.SaveFlag, 23L)   'pagechain
-                                                }
-                                                bmp1.SaveAdd(imageAdd, encParams)
+                                            Using ist As Stream = irasm.AsStreamForRead()
+                                                Using imageAdd As Image = Image.FromStream(ist)
+                                                    writeTiffPage(tif, imageAdd, resolutionPDF)
+                                                End Using
                                             End Using
                                         End Using
                                     End Using
                                 End Using
-                            End Using
-                        Next
-                        encParams = New System.Drawing.Imaging.EncoderParameters()
-                        encParams.Param = New System.Drawing.Imaging.EncoderParameter() {
-                        New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.SaveFlag, 20L)       'FrameClose
-                        }
-                        bmp1.SaveAdd(encParams)
+                            Next
+                        End Using
                     End Using
                 End Using
             End Using
