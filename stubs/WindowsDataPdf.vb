@@ -64,6 +64,7 @@ Namespace Windows.Data.Pdf
         Private ReadOnly _file As String
         Private ReadOnly _password As String
         Private ReadOnly _sizes As New List(Of Windows.Foundation.Size)
+        Private ReadOnly _turned As New List(Of Boolean)
 
         Private Sub New(file As String, password As String)
             _file = file
@@ -91,7 +92,8 @@ Namespace Windows.Data.Pdf
                 Dim w As Double = Double.Parse(sizes(i).Groups(1).Value, Globalization.CultureInfo.InvariantCulture) * 96 / 72
                 Dim h As Double = Double.Parse(sizes(i).Groups(2).Value, Globalization.CultureInfo.InvariantCulture) * 96 / 72
                 ' A page turned by 90 or 270 is shown, and so measured, on its side.
-                If i < rots.Count AndAlso (CInt(rots(i).Groups(1).Value) Mod 180) = 90 Then
+                doc._turned.Add(i < rots.Count AndAlso (CInt(rots(i).Groups(1).Value) Mod 180) = 90)
+                If doc._turned(i) Then
                     doc._sizes.Add(New Windows.Foundation.Size With {.Width = h, .Height = w})
                 Else
                     doc._sizes.Add(New Windows.Foundation.Size With {.Width = w, .Height = h})
@@ -101,7 +103,7 @@ Namespace Windows.Data.Pdf
         End Function
 
         Public Function GetPage(index As UInteger) As PdfPage
-            Return New PdfPage(Me, CInt(index), _sizes(CInt(index)))
+            Return New PdfPage(Me, CInt(index), _sizes(CInt(index)), _turned(CInt(index)))
         End Function
 
         Friend Function RunPoppler(tool As String, args As String) As Byte()
@@ -137,18 +139,23 @@ Namespace Windows.Data.Pdf
         Implements IDisposable
         Private ReadOnly _doc As PdfDocument
         Private ReadOnly _index As Integer
+        Private ReadOnly _turned As Boolean
         Public ReadOnly Property Size As Windows.Foundation.Size
 
-        Friend Sub New(doc As PdfDocument, index As Integer, size As Windows.Foundation.Size)
+        Friend Sub New(doc As PdfDocument, index As Integer, size As Windows.Foundation.Size, turned As Boolean)
             _doc = doc
             _index = index
+            _turned = turned
             Me.Size = size
         End Sub
 
         ''' <summary>Writes the page, upright as a viewer shows it, as PNG at the asked size.</summary>
         Public Function RenderToStreamAsync(stream As Global.Windows.Storage.Streams.IRandomAccessStream, options As PdfPageRenderOptions) As Task
             Dim n As Integer = _index + 1
-            Dim png As Byte() = _doc.RunPoppler("pdftoppm", String.Format("-png -f {0} -l {0} -scale-to-x {1} -scale-to-y {2}", n, options.DestinationWidth, options.DestinationHeight))
+            ' pdftoppm scales the page before turning it, so a page on its side swaps the sizes.
+            Dim w As UInteger = If(_turned, options.DestinationHeight, options.DestinationWidth)
+            Dim h As UInteger = If(_turned, options.DestinationWidth, options.DestinationHeight)
+            Dim png As Byte() = _doc.RunPoppler("pdftoppm", String.Format("-png -f {0} -l {0} -scale-to-x {1} -scale-to-y {2}", n, w, h))
             CType(stream, Windows.Storage.Streams.StreamWrapper).Inner.Write(png, 0, png.Length)
             Return Task.FromResult(True)
         End Function
