@@ -76,7 +76,8 @@ Public Module TestEnv
         Try
             Return obj.GetType().GetMethod(name, Flags).Invoke(obj, args)
         Catch ex As TargetInvocationException
-            Throw ex.InnerException
+            Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex.InnerException).Throw()
+            Return Nothing
         End Try
     End Function
 
