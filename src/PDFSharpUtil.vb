@@ -41,12 +41,13 @@ Public Class PDFSharpUtil
         Dim outPdf As PdfDocument = New PdfDocument
         Dim srcPdf As PdfDocument = PdfReader.Open(srcName, passPdf, PdfDocumentOpenMode.Import)
         For Each page As PdfPage In srcPdf.Pages
-            ' In image mode only blank pages of the same size are created, because each page is
-            ' later covered entirely by a rendered bitmap.
+            ' In image mode only blank pages of the size displayed are created, because each page
+            ' is later covered entirely by a rendered bitmap; a page turned by 90 or 270 swaps
+            ' its MediaBox's width and height.
             If isImgSave Then
                 Dim newPage As PdfPage = outPdf.AddPage()
-                newPage.Width = page.Width
-                newPage.Height = page.Height
+                newPage.Width = If(page.Rotate Mod 180 = 0, page.Width, page.Height)
+                newPage.Height = If(page.Rotate Mod 180 = 0, page.Height, page.Width)
             Else
                 outPdf.AddPage(page)
             End If
@@ -142,7 +143,7 @@ Public Class PDFSharpUtil
                         Dim xptW As Integer = CInt(itemData.SzLifeSize.Width / (SystemUtil.WinResolution() / InfoPdfImage.PT_RESOLUTION))
                         Dim xptH As Integer = CInt(itemData.SzLifeSize.Height / (SystemUtil.WinResolution() / InfoPdfImage.PT_RESOLUTION))
                         Dim rect As New XRect(xptX, xptY, xptW, xptH)
-                        gfx.DrawString(textImage.Text, xf, XBrushes.Black, rect, XStringFormats.CenterLeft)
+                        gfx.DrawString(textImage.Text, xf, New XSolidBrush(XColor.FromArgb(textImage.TextColor.ToArgb())), rect, XStringFormats.CenterLeft)
                     Else
                         Dim bmpText As System.Drawing.Bitmap = New Bitmap(itemData.SzLifeSize.Width, itemData.SzLifeSize.Height)
                         Dim gText As System.Drawing.Graphics = Graphics.FromImage(bmpText)

@@ -251,8 +251,9 @@ Public Class SystemUtil
     Public Shared Function BitmapCopyNew(bmp As Image) As Bitmap
         Dim bmpRet As Bitmap = New Bitmap(bmp)
         ' The Bitmap constructor does not keep the source DPI. It is restored so that
-        ' resolution-based scaling of the copy still works.
-        bmpRet.SetResolution(bmp.HorizontalResolution, bmp.VerticalResolution)
+        ' resolution-based scaling of the copy still works. Mono reads a .bmp (or a TIFF without a
+        ' resolution tag) at 0 dpi, which is taken as the 96 dpi Windows reads it at.
+        bmpRet.SetResolution(If(bmp.HorizontalResolution > 0, bmp.HorizontalResolution, 96), If(bmp.VerticalResolution > 0, bmp.VerticalResolution, 96))
         Return bmpRet
     End Function
 

@@ -63,10 +63,14 @@ Public Class SaveTests
         Return c.R > 180 AndAlso c.R < 230 AndAlso c.R = c.G AndAlso c.G = c.B
     End Function
 
-    Private Shared Function HasDark(b As Bitmap, area As Rectangle) As Boolean
+    Private Shared Function IsDark(c As Color) As Boolean
+        Return c.GetBrightness() < 0.3
+    End Function
+
+    Private Shared Function HasPixel(b As Bitmap, area As Rectangle, match As Func(Of Color, Boolean)) As Boolean
         For x As Integer = area.Left To area.Right
             For y As Integer = area.Top To area.Bottom
-                If b.GetPixel(x, y).GetBrightness() < 0.3 Then Return True
+                If match(b.GetPixel(x, y)) Then Return True
             Next
         Next
         Return False
@@ -75,12 +79,13 @@ Public Class SaveTests
     <Fact>
     Public Sub SavesItemsOverPagesWithLicenceMarkOnEach()
         Edit(MakePdf("save.pdf", Nothing, {612, 792, 0}, {842, 595, 0}))
+        CType(Priv(frm, "_pageItem"), List(Of List(Of ItemData)))(0).OfType(Of TextItemData).Single().TextColor = Color.Red
         Dim dest As String = Save("save_out.pdf")
         Assert.Null(Priv(frm, "_infoImage"))
         Dim p1 As Bitmap = Render(dest, 1)
         Assert.True(IsRed(p1.GetPixel(220, 145)))
         Assert.False(IsRed(p1.GetPixel(90, 145)))
-        Assert.True(HasDark(p1, New Rectangle(105, 310, 60, 40)))
+        Assert.True(HasPixel(p1, New Rectangle(105, 310, 60, 40), AddressOf IsRed))
         For Each page As Bitmap In {p1, Render(dest, 2)}
             Assert.True(IsMark(page.GetPixel(100, 40)))
         Next
@@ -94,21 +99,23 @@ Public Class SaveTests
         Assert.Matches("/Subtype\s*/Image", raw)
         Dim p1 As Bitmap = Render(dest, 1)
         Assert.True(IsRed(p1.GetPixel(220, 145)))
-        Assert.True(HasDark(p1, New Rectangle(105, 310, 60, 40)))
+        Assert.True(HasPixel(p1, New Rectangle(105, 310, 60, 40), AddressOf IsDark))
         Assert.True(IsMark(p1.GetPixel(100, 40)))
     End Sub
 
     <Theory>
-    <InlineData(90)>
-    <InlineData(180)>
-    <InlineData(270)>
-    Public Sub ItemsLandWhereSeenOnTurnedPages(rotate As Integer)
+    <InlineData(90, False)>
+    <InlineData(180, False)>
+    <InlineData(270, False)>
+    <InlineData(90, True)>
+    Public Sub ItemsLandWhereSeenOnTurnedPages(rotate As Integer, asImages As Boolean)
         Edit(MakePdf("rot" & rotate & ".pdf", Nothing, {612, 792, rotate}))
-        Dim p1 As Bitmap = Render(Save("rot_out" & rotate & ".pdf"), 1)
+        Dim p1 As Bitmap = Render(Save("rot_out" & rotate & asImages & ".pdf", Sub(f) CType(Priv(f, "chkImageSave"), CheckBox).Checked = asImages), 1)
+        Assert.Equal(New Size(If(rotate = 180, 816, 1056), If(rotate = 180, 1056, 816)), p1.Size)
         Assert.True(IsRed(p1.GetPixel(220, 145)))
         Assert.True(IsRed(p1.GetPixel(110, 110)))
         Assert.False(IsRed(p1.GetPixel(90, 145)))
-        Assert.True(HasDark(p1, New Rectangle(105, 310, 60, 40)))
+        Assert.True(HasPixel(p1, New Rectangle(105, 310, 60, 40), AddressOf IsDark))
     End Sub
 
     <Fact>

@@ -34,13 +34,14 @@ Public Class SettingsTests
         Return e
     End Function
 
-    Private Shared Function Png(name As String, w As Integer, h As Integer, c As Color) As String
+    ''' <summary>An image file of one colour, written as BMP for a .bmp name and as PNG otherwise.</summary>
+    Private Shared Function ImageFile(name As String, w As Integer, h As Integer, c As Color) As String
         Dim file As String = Path.Combine(Dir, name)
         Using b As New Bitmap(w, h)
             Using g As Graphics = Graphics.FromImage(b)
                 g.Clear(c)
             End Using
-            b.Save(file, Imaging.ImageFormat.Png)
+            b.Save(file, If(name.EndsWith(".bmp"), Imaging.ImageFormat.Bmp, Imaging.ImageFormat.Png))
         End Using
         Return file
     End Function
@@ -89,8 +90,8 @@ Public Class SettingsTests
         Run(dlg, "cmdCustomAdd_Click", dlg, EventArgs.Empty)
         Ctl(Of TextBox)("textCustomName").Text = "承認"
         Run(dlg, "cmdCustomAdd_Click", dlg, EventArgs.Empty)
-        Assert.Equal(DragDropEffects.Copy, Drop("textStampImage", Png("stamp.PNG", 60, 30, Color.Blue)).Effect)
-        Drop("textSmallImage", Png("small.bmp", 20, 10, Color.Green))
+        Assert.Equal(DragDropEffects.Copy, Drop("textStampImage", ImageFile("stamp.PNG", 60, 30, Color.Blue)).Effect)
+        Drop("textSmallImage", ImageFile("small.bmp", 20, 10, Color.Green))
         Ctl(Of CheckBox)("chkCustomResize").Checked = True
         Run(dlg, "cmdCustomAdd_Click", dlg, EventArgs.Empty)
         Pump()
@@ -102,7 +103,7 @@ Public Class SettingsTests
 
         Choose("gviewCustom", 0)
         Run(dlg, "linkSmallClear_LinkClicked", dlg, Nothing)
-        Drop("textStampImage", Png("stamp2.gif", 30, 30, Color.Red))
+        Drop("textStampImage", ImageFile("stamp2.gif", 30, 30, Color.Red))
         Ctl(Of TextBox)("textCustomName").Text = "却下"
         Run(dlg, "cmdCustomSave_Click", dlg, EventArgs.Empty)
         Assert.Equal("却下", cust.StampName)
@@ -116,7 +117,9 @@ Public Class SettingsTests
 
     <Fact>
     Public Sub SavedDefinitionsLoadAtNextStartAndBarIsRebuiltOnClose()
-        ann.CustomStamp.Add(New InfoCustomStamp With {.StampName = "mine", .Bmp = New Bitmap(Png("c.png", 30, 20, Color.Blue)), .IsResize = True})
+        Ctl(Of TextBox)("textCustomName").Text = "mine"
+        Drop("textStampImage", ImageFile("c.bmp", 30, 20, Color.Blue))
+        Run(dlg, "cmdCustomAdd_Click", dlg, EventArgs.Empty)
         ann.SampleStamp(0).StampName = "部外秘"
         Ctl(Of CheckBox)("chkGrpNippu").Checked = False
         Run(dlg, "cmdSave_Click", dlg, EventArgs.Empty)
@@ -126,6 +129,10 @@ Public Class SettingsTests
             frm.Show()
             Dim tips = Function() CType(Priv(frm, "toolStrip_Annotation"), ToolStrip).Items.OfType(Of ToolStripButton).Select(Function(b) b.ToolTipText).ToArray()
             Assert.Equal({"TEXT", "部外秘", "重要", "mine"}, tips())
+            Run(frm, "loadPDF", MakePdf("defs.pdf", Nothing, {612, 792, 0}), 96.0F)
+            CType(Priv(frm, "toolStrip_Annotation"), ToolStrip).Items.OfType(Of ToolStripButton).Last().PerformClick()
+            Run(frm, "picPdf_MouseDown", frm, Mouse(50, 50))
+            Assert.Equal(New Size(30, 20), CType(Priv(frm, "_pageItem"), List(Of List(Of ItemData)))(0).Single().SzLifeSize)
             Answer("FormAppEnv", Sub(f)
                                      CType(Priv(f, "chkGrpSample"), CheckBox).Checked = False
                                      Click(f, "cmdCancel")
