@@ -666,7 +666,7 @@ Public Class FormAppEnv
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         Finally
-            If Not frm Is Nothing Then frm = Nothing
+            If Not frm Is Nothing Then frm.Dispose()
         End Try
     End Sub
 
@@ -761,6 +761,11 @@ Public Class FormAppEnv
                 Dim defLen As Integer = BitConverter.ToInt32(defLenBytes, 0)
                 Dim defBytes As Byte() = New Byte(defLen - 1) {}
                 fs.Read(defBytes, 0, defBytes.Length)
+                ' A file cut short after its header ends before all of these bytes are read.
+                If fs.Position <> headLen + defLenBytes.Length + defBytes.Length Then
+                    MessageBox.Show("指定されたファイルは本ツールの定義情報ファイルではありません")
+                    Return
+                End If
                 ' The saved definition file is overwritten before _annData is reloaded, so it must
                 ' hold the imported data by then.
                 Using ts As FileStream = New FileStream(fname, FileMode.Create)
@@ -833,6 +838,7 @@ Public Class FormAppEnv
             Dim frm As FormOpeEnv = New FormOpeEnv
             frm.SetInitializeForm(_opeEnv)
             frm.ShowDialog()
+            frm.Dispose()
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try

@@ -1101,7 +1101,9 @@ Public Class FormMain
                     If item.IsSelected = True Then
                         Dim imageRect As Rectangle = New Rectangle(item.PosDisplay, item.SzDisplay)
                         ' Only the first selected item is removed. The Return stops the loop
-                        ' before the shifted indexes are used.
+                        ' before the shifted indexes are used. A pending copy still reads its
+                        ' source's bitmap, so that one is not disposed.
+                        If item IsNot _copyItem AndAlso TypeOf (item) Is ImageItemData Then CType(item, ImageItemData).Dispose()
                         _pageItem(pages).RemoveAt(index)
                         picInvalidate(imageRect)
                         Return
@@ -1192,7 +1194,9 @@ Public Class FormMain
             itemNippu.FixedDate = formNippuData.FixedDate
             ' The date stamp image is rebuilt from the edited texts and date. The handles are
             ' moved only when the item is selected, because they are drawn only then.
+            Dim bmpOld As Bitmap = itemNippu.Bmp
             itemNippu.Bmp = SystemUtil.MakeNippuBmp(itemNippu)
+            bmpOld.Dispose()
             itemNippu.ResolutionX = itemNippu.Bmp.HorizontalResolution
             itemNippu.ResolutionY = itemNippu.Bmp.VerticalResolution
             itemNippu.Width = itemNippu.Bmp.Width
@@ -1279,6 +1283,7 @@ Public Class FormMain
                 Dim item As ItemData = _pageItem(pages)(index)
                 If item.IsSelected = True Then
                     Dim imageRect As Rectangle = New Rectangle(item.PosDisplay, item.SzDisplay)
+                    If item IsNot _copyItem AndAlso TypeOf (item) Is ImageItemData Then CType(item, ImageItemData).Dispose()
                     _pageItem(pages).RemoveAt(index)
                     picInvalidate(imageRect)
                     Return

@@ -143,7 +143,14 @@ Public Class PDFSharpUtil
                         Dim xptW As Integer = CInt(itemData.SzLifeSize.Width / (SystemUtil.WinResolution() / InfoPdfImage.PT_RESOLUTION))
                         Dim xptH As Integer = CInt(itemData.SzLifeSize.Height / (SystemUtil.WinResolution() / InfoPdfImage.PT_RESOLUTION))
                         Dim rect As New XRect(xptX, xptY, xptW, xptH)
-                        gfx.DrawString(textImage.Text, xf, New XSolidBrush(XColor.FromArgb(textImage.TextColor.ToArgb())), rect, XStringFormats.CenterLeft)
+                        Dim format As XStringFormat = XStringFormats.CenterLeft
+                        Select Case textImage.TextAlign
+                            Case EnumTextAlign.Center
+                                format = XStringFormats.Center
+                            Case EnumTextAlign.Right
+                                format = XStringFormats.CenterRight
+                        End Select
+                        gfx.DrawString(textImage.Text, xf, New XSolidBrush(XColor.FromArgb(textImage.TextColor.ToArgb())), rect, format)
                     Else
                         Dim bmpText As System.Drawing.Bitmap = New Bitmap(itemData.SzLifeSize.Width, itemData.SzLifeSize.Height)
                         Dim gText As System.Drawing.Graphics = Graphics.FromImage(bmpText)
@@ -172,7 +179,15 @@ Public Class PDFSharpUtil
                         Else
                             f = New Font(textImage.FontFamily, textImage.FontSize, style)
                         End If
-                        TextRenderer.DrawText(gText, textImage.Text, f, rectDest, textImage.TextColor, Color.White, TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
+                        Dim flags As TextFormatFlags = TextFormatFlags.Default
+                        Select Case textImage.TextAlign
+                            Case EnumTextAlign.Center
+                                flags = TextFormatFlags.HorizontalCenter
+                            Case EnumTextAlign.Right
+                                flags = TextFormatFlags.Right
+                        End Select
+                        TextRenderer.DrawText(gText, textImage.Text, f, rectDest, textImage.TextColor, Color.White, flags Or TextFormatFlags.VerticalCenter)
+                        f.Dispose()
                         gText.Dispose()
 
                         ' White is both the fill and the transparent key, so only the text pixels
@@ -256,14 +271,14 @@ Public Class PDFSharpUtil
         ' Font sizes are also scaled by the screen resolution relative to 96 dpi.
         Dim dblDpi As Double = SystemUtil.WinResolution() / 96
         If Not infoLic.IsLicense Then
-            Dim pos As Point = New Point(CInt(itemLic.PosLifeSize.X * dbR), CInt(itemLic.PosLifeSize.Y * dbR2))
-            Dim sz As Size = New Size(CInt(itemLic.SzLifeSize.Width * dbR), CInt(itemLic.SzLifeSize.Height * dbR2))
+            Dim pos As Point = New Point(CInt(itemLic.PosLifeSize.X * dbR2), CInt(itemLic.PosLifeSize.Y * dbR))
+            Dim sz As Size = New Size(CInt(itemLic.SzLifeSize.Width * dbR2), CInt(itemLic.SzLifeSize.Height * dbR))
             Dim rect As Rectangle = New Rectangle(pos, sz)
             g.DrawImage(itemLic.Bmp, rect)
         End If
         For Each itemData As ItemData In listItem
-            Dim pos As Point = New Point(CInt(itemData.PosLifeSize.X * dbR), CInt(itemData.PosLifeSize.Y * dbR2))
-            Dim sz As Size = New Size(CInt(itemData.SzLifeSize.Width * dbR), CInt(itemData.SzLifeSize.Height * dbR2))
+            Dim pos As Point = New Point(CInt(itemData.PosLifeSize.X * dbR2), CInt(itemData.PosLifeSize.Y * dbR))
+            Dim sz As Size = New Size(CInt(itemData.SzLifeSize.Width * dbR2), CInt(itemData.SzLifeSize.Height * dbR))
             Dim rect As Rectangle = New Rectangle(pos, sz)
             Select Case itemData.ItemType
                 Case EnumItemType.Stamp, EnumItemType.Nippu
@@ -320,6 +335,8 @@ Public Class PDFSharpUtil
             ' placed size.
             gfx.DrawImage(img, 0, 0, page.Width, page.Height)
         End Using
+        img.Dispose()
+        mem.Dispose()
     End Sub
 
     ''' <summary>

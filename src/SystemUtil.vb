@@ -154,6 +154,7 @@ Public Class SystemUtil
 
         Dim bmp9 As System.Drawing.Bitmap = MakeTextBmp("'" & workDate.ToString("yy.MM.dd"), TextFont2, RedColor, SourceRect)
         gBmp.DrawImage(bmp9, DayRect, SourceRect, GraphicsUnit.Pixel)
+        bmp9.Dispose()
         TextFont.Dispose()
         TextFont2.Dispose()
 
@@ -195,6 +196,7 @@ Public Class SystemUtil
 
         Dim bmp9 As System.Drawing.Bitmap = MakeTextBmp("'" & workDate.ToString("yy.MM.dd"), TextFont2, RedColor, SourceRect)
         gBmp.DrawImage(bmp9, DayRect, SourceRect, GraphicsUnit.Pixel)
+        bmp9.Dispose()
         TextFont.Dispose()
         TextFont2.Dispose()
 

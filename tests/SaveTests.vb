@@ -12,7 +12,7 @@ Public Class SaveTests
         frm.Dispose()
     End Sub
 
-    ''' <summary>Loads the PDF, places the red 社外秘 stamp at (100, 100) and the text "Hi" at (100, 300) on page 1.</summary>
+    ''' <summary>Loads the PDF, places the red 社外秘 stamp at (100, 100) and the right-aligned text "Hi" at (100, 300) on page 1.</summary>
     Private Sub Edit(pdf As String)
         SetPriv(frm, "_pdfName", pdf)
         Run(frm, "loadPDF", pdf, 96.0F)
@@ -20,7 +20,7 @@ Public Class SaveTests
         bar.Items.OfType(Of ToolStripButton).First(Function(b) b.ToolTipText = "社外秘").PerformClick()
         Run(frm, "picPdf_MouseDown", frm, Mouse(100, 100))
         Dim pages As List(Of List(Of ItemData)) = Priv(frm, "_pageItem")
-        Dim text As New TextItemData With {.Text = "Hi", .FontFamily = "IPAexゴシック", .FontSize = 40, .TextColor = Color.Black,
+        Dim text As New TextItemData With {.Text = "Hi", .FontFamily = "IPAexゴシック", .FontSize = 40, .TextColor = Color.Black, .TextAlign = EnumTextAlign.Right,
             .PosLifeSize = New Point(100, 300), .SzLifeSize = New Size(120, 60)}
         pages(0).Add(text)
     End Sub
@@ -67,6 +67,11 @@ Public Class SaveTests
         Return c.GetBrightness() < 0.3
     End Function
 
+    ''' <summary>The right-aligned text "Hi" ends at the right of its box (100 to 220) and leaves the left free.</summary>
+    Private Shared Function TextAtRight(b As Bitmap, match As Func(Of Color, Boolean)) As Boolean
+        Return HasPixel(b, New Rectangle(190, 305, 25, 50), match) AndAlso Not HasPixel(b, New Rectangle(102, 305, 30, 50), match)
+    End Function
+
     Private Shared Function HasPixel(b As Bitmap, area As Rectangle, match As Func(Of Color, Boolean)) As Boolean
         For x As Integer = area.Left To area.Right
             For y As Integer = area.Top To area.Bottom
@@ -85,7 +90,7 @@ Public Class SaveTests
         Dim p1 As Bitmap = Render(dest, 1)
         Assert.True(IsRed(p1.GetPixel(220, 145)))
         Assert.False(IsRed(p1.GetPixel(90, 145)))
-        Assert.True(HasPixel(p1, New Rectangle(105, 310, 60, 40), AddressOf IsRed))
+        Assert.True(TextAtRight(p1, AddressOf IsRed))
         For Each page As Bitmap In {p1, Render(dest, 2)}
             Assert.True(IsMark(page.GetPixel(100, 40)))
         Next
@@ -99,7 +104,7 @@ Public Class SaveTests
         Assert.Matches("/Subtype\s*/Image", raw)
         Dim p1 As Bitmap = Render(dest, 1)
         Assert.True(IsRed(p1.GetPixel(220, 145)))
-        Assert.True(HasPixel(p1, New Rectangle(105, 310, 60, 40), AddressOf IsDark))
+        Assert.True(TextAtRight(p1, AddressOf IsDark))
         Assert.True(IsMark(p1.GetPixel(100, 40)))
     End Sub
 
@@ -115,7 +120,7 @@ Public Class SaveTests
         Assert.True(IsRed(p1.GetPixel(220, 145)))
         Assert.True(IsRed(p1.GetPixel(110, 110)))
         Assert.False(IsRed(p1.GetPixel(90, 145)))
-        Assert.True(HasPixel(p1, New Rectangle(105, 310, 60, 40), AddressOf IsDark))
+        Assert.True(TextAtRight(p1, AddressOf IsDark))
     End Sub
 
     <Fact>
