@@ -576,8 +576,6 @@ Public Class FormAppEnv
     Private Sub cmdSave_Click(sender As Object, e As EventArgs) Handles cmdSave.Click
 
         Try
-            Dim ImgCv As New ImageConverter
-            Dim msAnn As MemoryStream  ' サンプルStamp保存用メモリストリーム
             Dim savedata As Byte()   ' 各種定義情報リスト保存用
             Dim savesize As Byte() ' データ長
 
@@ -592,8 +590,7 @@ Public Class FormAppEnv
                     savedata = BitConverter.GetBytes(_annData.SampleStamp.Count)
                     ms_Sample.Write(savedata, 0, savedata.Length)
                     For Each st As InfoSampleStamp In _annData.SampleStamp
-                        msAnn = ms_Sample
-                        st.SaveMem(msAnn)
+                        st.SaveMem(ms_Sample)
                     Next
                     ' Each section's length is known only after the section is fully built, which
                     ' is why each one goes into its own MemoryStream before being copied into ms.
@@ -609,8 +606,7 @@ Public Class FormAppEnv
                     savedata = BitConverter.GetBytes(_annData.NippuStamp.Count)
                     ms_Nippu.Write(savedata, 0, savedata.Length)
                     For Each st As InfoNippuStamp In _annData.NippuStamp
-                        msAnn = ms_Nippu
-                        st.SaveMem(msAnn)
+                        st.SaveMem(ms_Nippu)
                     Next
                     savesize = BitConverter.GetBytes(ms_Nippu.Length)
                     ms.Write(savesize, 0, savesize.Length)
@@ -623,8 +619,7 @@ Public Class FormAppEnv
                     savedata = BitConverter.GetBytes(_annData.CustomStamp.Count)
                     ms_Custom.Write(savedata, 0, savedata.Length)
                     For Each st As InfoCustomStamp In _annData.CustomStamp
-                        msAnn = ms_Custom
-                        st.SaveMem(msAnn)
+                        st.SaveMem(ms_Custom)
                     Next
                     savesize = BitConverter.GetBytes(ms_Custom.Length)
                     ms.Write(savesize, 0, savesize.Length)

@@ -521,7 +521,7 @@ Public Class FormMain
     End Sub
 
     Private Sub enabledUpDown()
-        If _dispRate >= 2.0 Then
+        If _dispRate >= MAX_RATE Then
             btn_Up.Enabled = False
         Else
             btn_Up.Enabled = True
@@ -1250,7 +1250,6 @@ Public Class FormMain
             Dim pages As Integer = _infoImage.NowPage - 1
             For Each item In _pageItem(pages)
                 If item.IsSelected = True Then
-                    Dim drawRect As Rectangle = New Rectangle(item.PosDisplay, item.SzDisplay)
                     kickItemProperty(item, item.PosDisplay.X, item.PosDisplay.Y)
                 End If
             Next

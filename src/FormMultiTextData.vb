@@ -64,9 +64,8 @@ Public Class FormMultiTextData
             dlg.FullOpen = True
             dlg.ShowHelp = False
             dlg.SolidColorOnly = False
-            Dim dlgret = dlg.ShowDialog()
             ' Cancelling keeps the previous colour.
-            If dlgret = DialogResult.Cancel Then Exit Sub
+            If dlg.ShowDialog() = DialogResult.Cancel Then Exit Sub
             lblTextColor.BackColor = dlg.Color
         Catch ex As Exception
             MessageBox.Show(ex.Message)

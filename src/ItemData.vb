@@ -19,8 +19,6 @@ Public MustInherit Class ItemData
     Public SelRectLB As Rectangle = New Rectangle(0, 0, 0, 0)
     Public SelRectRB As Rectangle = New Rectangle(0, 0, 0, 0)
 
-    Private disposedValue As Boolean
-
     Protected MustOverride Function GetOffsetPosLifeSize(x As Integer, y As Integer, dblR As Double) As Point
 
     ''' <summary>
