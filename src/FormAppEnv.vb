@@ -195,8 +195,8 @@ Public Class FormAppEnv
             Dim bmp As Bitmap = SystemUtil.BitmapCopyNew(info.Bmp)
             picStampImage.Image = bmp
             If Not info.SmallBmp Is Nothing Then
-                Dim bmp2 As Bitmap = SystemUtil.BitmapCopyNew(info.SmallBmp)
-                picSmallImage.Image = bmp2
+                Dim bmpSmall As Bitmap = SystemUtil.BitmapCopyNew(info.SmallBmp)
+                picSmallImage.Image = bmpSmall
             End If
             textCustomName.Text = info.StampName
             chkCustomResize.Checked = info.IsResize

@@ -162,13 +162,13 @@ Public Class FormMain
         If _annData.UsedNippu = True Then
             Dim indexNippu As Integer = 0
             For Each stampNippu In _annData.NippuStamp
-                Dim bmpNippyTool As Bitmap = Nothing
+                Dim bmpNippuTool As Bitmap = Nothing
                 If stampNippu.SmallBmp IsNot Nothing Then
-                    bmpNippyTool = toToolStripIcon(stampNippu.SmallBmp)
+                    bmpNippuTool = toToolStripIcon(stampNippu.SmallBmp)
                 Else
-                    bmpNippyTool = toToolStripIcon(stampNippu.Bmp)
+                    bmpNippuTool = toToolStripIcon(stampNippu.Bmp)
                 End If
-                Dim tbtnNippu As ToolStripButton = New ToolStripButton(bmpNippyTool)
+                Dim tbtnNippu As ToolStripButton = New ToolStripButton(bmpNippuTool)
                 tbtnNippu.Name = TOOLSTRIP_NAME_NIPPU + indexNippu.ToString()
                 tbtnNippu.ImageScaling = ToolStripItemImageScaling.SizeToFit
                 tbtnNippu.CheckOnClick = True
@@ -415,8 +415,8 @@ Public Class FormMain
 
             ' Only the current page's items are converted to the new rate. Other pages are
             ' converted when navigation calls this again.
-            Dim pages As Integer = _infoImage.NowPage - 1
-            For Each itemLeaf In _pageItem(pages)
+            Dim pageIdx As Integer = _infoImage.NowPage - 1
+            For Each itemLeaf In _pageItem(pageIdx)
                 itemLeaf.SetUpDownDisplayPos(_dispRate)
             Next
             _licItem.SetUpDownDisplayPos(_dispRate)
@@ -572,7 +572,7 @@ Public Class FormMain
             If _infoImage IsNot Nothing Then
                 Dim insOperatingEnv As InsOperatingEnv = InsOperatingEnv.GetInstance()
 
-                Dim pages As Integer = _infoImage.NowPage - 1
+                Dim pageIdx As Integer = _infoImage.NowPage - 1
                 ' Precedence on a left press: a pending copy is placed first, then a pending
                 ' stamp, and only then does the press select or drag. Both pending modes end after
                 ' one placement.
@@ -597,7 +597,7 @@ Public Class FormMain
                     If newItem.EnableResize = True Then
                         newItem.SetEncloseRect()
                     End If
-                    _pageItem(pages).Add(newItem)
+                    _pageItem(pageIdx).Add(newItem)
                     Dim rect As Rectangle = New Rectangle(newItem.PosDisplay, newItem.SzDisplay)
                     picInvalidate(rect)
                     Return
@@ -646,7 +646,7 @@ Public Class FormMain
                             itemData.SzDisplay = New Size(itemData.SzLifeSize.Width * _dispRate, itemData.SzLifeSize.Height * _dispRate)
                             itemData.PosDisplay = New Point(e.X, e.Y)
                             itemData.EnableResize = False
-                            _pageItem(pages).Add(itemData)
+                            _pageItem(pageIdx).Add(itemData)
                             Dim rect As Rectangle = New Rectangle(itemData.PosDisplay, itemData.SzDisplay)
                             picInvalidate(rect)
 
@@ -670,7 +670,7 @@ Public Class FormMain
                             If itemData.EnableResize = True Then
                                 itemData.SetEncloseRect()
                             End If
-                            _pageItem(pages).Add(itemData)
+                            _pageItem(pageIdx).Add(itemData)
                             Dim rect As Rectangle = New Rectangle(itemData.PosDisplay, itemData.SzDisplay)
                             picInvalidate(rect)
 
@@ -696,7 +696,7 @@ Public Class FormMain
                             If itemData.EnableResize = True Then
                                 itemData.SetEncloseRect()
                             End If
-                            _pageItem(pages).Add(itemData)
+                            _pageItem(pageIdx).Add(itemData)
                             Dim rect As Rectangle = New Rectangle(itemData.PosDisplay, itemData.SzDisplay)
                             picInvalidate(rect)
 
@@ -717,7 +717,7 @@ Public Class FormMain
                             If itemData.EnableResize = True Then
                                 itemData.SetEncloseRect()
                             End If
-                            _pageItem(pages).Add(itemData)
+                            _pageItem(pageIdx).Add(itemData)
                             Dim rect As Rectangle = New Rectangle(itemData.PosDisplay, itemData.SzDisplay)
                             picInvalidate(rect)
 
@@ -728,7 +728,7 @@ Public Class FormMain
                 ' Only one item is selected at a time: any previous selection is cleared. The old
                 ' and new frames are repainted together.
                 Dim selectRect As Rectangle = New Rectangle()
-                For Each item In _pageItem(pages)
+                For Each item In _pageItem(pageIdx)
                     If item.IsSelected = True Then
                         selectRect = New Rectangle(item.PosDisplay, item.SzDisplay)
                         item.IsSelected = False
@@ -739,8 +739,8 @@ Public Class FormMain
                 Dim drawFlag As Boolean = False
                 ' The list is walked from the end because later items are painted on top. The
                 ' topmost item under the cursor therefore wins the hit test.
-                For index As Integer = _pageItem(pages).Count() - 1 To 0 Step -1
-                    Dim item As ItemData = _pageItem(pages)(index)
+                For index As Integer = _pageItem(pageIdx).Count() - 1 To 0 Step -1
+                    Dim item As ItemData = _pageItem(pageIdx)(index)
                     Dim nowRect As Rectangle = New Rectangle(item.PosDisplay, item.SzDisplay)
                     If nowRect.Contains(e.X, e.Y) = True Then
                         ' Corner handles exist only on resizable items. A press inside the item
@@ -778,12 +778,12 @@ Public Class FormMain
             End If
         ElseIf e.Button = MouseButtons.Right Then
             If _infoImage IsNot Nothing Then
-                Dim pages As Integer = _infoImage.NowPage - 1
+                Dim pageIdx As Integer = _infoImage.NowPage - 1
 
                 toolstripSelectedClear()
 
                 Dim selectRect As Rectangle = New Rectangle()
-                For Each item In _pageItem(pages)
+                For Each item In _pageItem(pageIdx)
                     If item.IsSelected = True Then
                         selectRect = New Rectangle(item.PosDisplay, item.SzDisplay)
                         item.IsSelected = False
@@ -792,8 +792,8 @@ Public Class FormMain
 
                 Dim afterRect As Rectangle = New Rectangle()
                 Dim drawFlag As Boolean = False
-                For index As Integer = _pageItem(pages).Count() - 1 To 0 Step -1
-                    Dim item As ItemData = _pageItem(pages)(index)
+                For index As Integer = _pageItem(pageIdx).Count() - 1 To 0 Step -1
+                    Dim item As ItemData = _pageItem(pageIdx)(index)
                     Dim nowRect As Rectangle = New Rectangle(item.PosDisplay, item.SzDisplay)
                     If nowRect.Contains(e.X, e.Y) = True Then
                         item.IsSelected = True
@@ -894,7 +894,7 @@ Public Class FormMain
                 If _infoImage Is Nothing Then
                     Return
                 End If
-                Dim pages As Integer = _infoImage.NowPage - 1
+                Dim pageIdx As Integer = _infoImage.NowPage - 1
                 If _dragging = EnumDraggingPos.Drag Then
                     _dragging = EnumDraggingPos.None
                     ' The total movement since the press, taken from _sPosDragSt, goes to the
@@ -904,7 +904,7 @@ Public Class FormMain
                     Dim offsetY As Integer = e.Y - _sPosDragSt.Y
                     _sPosDragSt = New Point(0, 0)
                     Dim rect As Rectangle = New Rectangle()
-                    For Each item In _pageItem(pages)
+                    For Each item In _pageItem(pageIdx)
                         If item.IsSelected = True Then
                             rect = New Rectangle(item.PosDisplay, item.SzDisplay)
                             item.SetOffsetLifeSize(offsetX, offsetY, _dispRate)
@@ -914,7 +914,7 @@ Public Class FormMain
                     picInvalidate(rect)
                 ElseIf _dragging <> EnumDraggingPos.None Then
                     _dragging = EnumDraggingPos.None
-                    For Each item In _pageItem(pages)
+                    For Each item In _pageItem(pageIdx)
                         If item.IsSelected = True Then
                             ' After a resize, the life-size values are derived again from the
                             ' display values at the current rate.
@@ -933,15 +933,15 @@ Public Class FormMain
             If _infoImage Is Nothing Then
                 Return
             End If
-            Dim pages As Integer = _infoImage.NowPage - 1
+            Dim pageIdx As Integer = _infoImage.NowPage - 1
             If _dragging = EnumDraggingPos.Drag Then
                 ' _sPosDrag is reset after each move, so offsets here are per event and not the
                 ' total since the press.
                 Dim offsetX As Integer = e.X - _sPosDrag.X
                 Dim offsetY As Integer = e.Y - _sPosDrag.Y
                 Dim selRect As Rectangle = New Rectangle()
-                For index As Integer = _pageItem(pages).Count() - 1 To 0 Step -1
-                    Dim item As ItemData = _pageItem(pages)(index)
+                For index As Integer = _pageItem(pageIdx).Count() - 1 To 0 Step -1
+                    Dim item As ItemData = _pageItem(pageIdx)(index)
                     If item.IsSelected = True Then
                         Dim beforeRect As Rectangle = New Rectangle(item.PosDisplay, item.SzDisplay)
                         item.SetOffsetDisplayPos(offsetX, offsetY, _dispRate)
@@ -956,8 +956,8 @@ Public Class FormMain
                 Dim offsetX As Integer = e.X - _sPosDrag.X
                 Dim offsetY As Integer = e.Y - _sPosDrag.Y
                 Dim selRect As Rectangle = New Rectangle()
-                For index As Integer = _pageItem(pages).Count() - 1 To 0 Step -1
-                    Dim item As ItemData = _pageItem(pages)(index)
+                For index As Integer = _pageItem(pageIdx).Count() - 1 To 0 Step -1
+                    Dim item As ItemData = _pageItem(pageIdx)(index)
                     If item.IsSelected = True Then
                         Dim beforeRect As Rectangle = New Rectangle(item.PosDisplay, item.SzDisplay)
                         item.SetScalingDisplay(offsetX, offsetY, _dragging)
@@ -971,8 +971,8 @@ Public Class FormMain
             End If
 
             Dim bDraw As Boolean = False
-            For index As Integer = _pageItem(pages).Count() - 1 To 0 Step -1
-                Dim item As ItemData = _pageItem(pages)(index)
+            For index As Integer = _pageItem(pageIdx).Count() - 1 To 0 Step -1
+                Dim item As ItemData = _pageItem(pageIdx)(index)
                 Dim nowRect As Rectangle = New Rectangle(item.PosDisplay, item.SzDisplay)
                 ' While a copy is pending, no move or resize cursor is shown, because the next
                 ' click places the copy instead.
@@ -1007,13 +1007,13 @@ Public Class FormMain
             If _infoImage Is Nothing Then
                 Return
             End If
-            Dim pages As Integer = _infoImage.NowPage - 1
+            Dim pageIdx As Integer = _infoImage.NowPage - 1
             ' The license image is painted first, below all annotations, and only while
             ' unlicensed. It is never in _pageItem, so it cannot be selected, moved or deleted,
             ' and it is passed to OutputPDF separately.
             LicensePaint(e.Graphics)
-            If _pageItem(pages).Count() > 0 Then
-                AnnotationPaint(e.Graphics, pages)
+            If _pageItem(pageIdx).Count() > 0 Then
+                AnnotationPaint(e.Graphics, pageIdx)
             End If
         Catch ex As Exception
         End Try
@@ -1026,9 +1026,9 @@ Public Class FormMain
         End If
     End Sub
 
-    Private Sub AnnotationPaint(g As Graphics, pages As Integer)
+    Private Sub AnnotationPaint(g As Graphics, pageIdx As Integer)
         ' List order is drawing order: items added later cover earlier ones.
-        For Each item In _pageItem(pages)
+        For Each item In _pageItem(pageIdx)
             Dim nowRect As Rectangle = New Rectangle(item.PosDisplay, item.SzDisplay)
             Select Case item.ItemType
                 Case EnumItemType.Stamp, EnumItemType.Nippu
@@ -1095,16 +1095,16 @@ Public Class FormMain
         ' focus.
         If _infoImage IsNot Nothing Then
             If e.KeyCode = Keys.Delete Then
-                Dim pages As Integer = _infoImage.NowPage - 1
-                For index As Integer = 0 To _pageItem(pages).Count() - 1
-                    Dim item As ItemData = _pageItem(pages)(index)
+                Dim pageIdx As Integer = _infoImage.NowPage - 1
+                For index As Integer = 0 To _pageItem(pageIdx).Count() - 1
+                    Dim item As ItemData = _pageItem(pageIdx)(index)
                     If item.IsSelected = True Then
                         Dim imageRect As Rectangle = New Rectangle(item.PosDisplay, item.SzDisplay)
                         ' Only the first selected item is removed. The Return stops the loop
                         ' before the shifted indexes are used. A pending copy still reads its
                         ' source's bitmap, so that one is not disposed.
                         If item IsNot _copyItem AndAlso TypeOf (item) Is ImageItemData Then CType(item, ImageItemData).Dispose()
-                        _pageItem(pages).RemoveAt(index)
+                        _pageItem(pageIdx).RemoveAt(index)
                         picInvalidate(imageRect)
                         Return
                     End If
@@ -1119,8 +1119,8 @@ Public Class FormMain
                 Return
             End If
             If e.Button = MouseButtons.Left Then
-                Dim pages As Integer = _infoImage.NowPage - 1
-                For Each item In _pageItem(pages)
+                Dim pageIdx As Integer = _infoImage.NowPage - 1
+                For Each item In _pageItem(pageIdx)
                     If item.IsSelected = True Then
                         Dim nowRect As Rectangle = New Rectangle(item.PosDisplay, item.SzDisplay)
                         ' The first click of the double-click has already selected the item in
@@ -1247,8 +1247,8 @@ Public Class FormMain
 
     Private Sub menuitem_Prop_Click(sender As Object, e As EventArgs) Handles menuitem_Prop.Click
         If _infoImage IsNot Nothing Then
-            Dim pages As Integer = _infoImage.NowPage - 1
-            For Each item In _pageItem(pages)
+            Dim pageIdx As Integer = _infoImage.NowPage - 1
+            For Each item In _pageItem(pageIdx)
                 If item.IsSelected = True Then
                     kickItemProperty(item, item.PosDisplay.X, item.PosDisplay.Y)
                 End If
@@ -1258,9 +1258,9 @@ Public Class FormMain
 
     Private Sub menuitem_Copy_Click(sender As Object, e As EventArgs) Handles menuitem_Copy.Click
         If _infoImage IsNot Nothing Then
-            Dim pages As Integer = _infoImage.NowPage - 1
-            For index As Integer = 0 To _pageItem(pages).Count() - 1
-                Dim item As ItemData = _pageItem(pages)(index)
+            Dim pageIdx As Integer = _infoImage.NowPage - 1
+            For index As Integer = 0 To _pageItem(pageIdx).Count() - 1
+                Dim item As ItemData = _pageItem(pageIdx)(index)
                 If item.IsSelected = True Then
                     Dim imageRect As Rectangle = New Rectangle(item.PosDisplay, item.SzDisplay)
                     item.IsSelected = False
@@ -1277,13 +1277,13 @@ Public Class FormMain
 
     Private Sub menuitem_Del_Click(sender As Object, e As EventArgs) Handles menuitem_Del.Click
         If _infoImage IsNot Nothing Then
-            Dim pages As Integer = _infoImage.NowPage - 1
-            For index As Integer = 0 To _pageItem(pages).Count() - 1
-                Dim item As ItemData = _pageItem(pages)(index)
+            Dim pageIdx As Integer = _infoImage.NowPage - 1
+            For index As Integer = 0 To _pageItem(pageIdx).Count() - 1
+                Dim item As ItemData = _pageItem(pageIdx)(index)
                 If item.IsSelected = True Then
                     Dim imageRect As Rectangle = New Rectangle(item.PosDisplay, item.SzDisplay)
                     If item IsNot _copyItem AndAlso TypeOf (item) Is ImageItemData Then CType(item, ImageItemData).Dispose()
-                    _pageItem(pages).RemoveAt(index)
+                    _pageItem(pageIdx).RemoveAt(index)
                     picInvalidate(imageRect)
                     Return
                 End If
@@ -1380,17 +1380,17 @@ Public Class FormMain
 
                     ' The rendered page is read into memory first, so the bitmap does not hold the
                     ' temp file open and the TIFF below can overwrite the same path.
-                    Using bmp1 As Bitmap = New Bitmap(New MemoryStream(File.ReadAllBytes(destTiff)))
+                    Using bmpFirst As Bitmap = New Bitmap(New MemoryStream(File.ReadAllBytes(destTiff)))
                         ' One TIFF page per PDF page, in page order, each carrying resolutionPDF as
                         ' its DPI, so InfoPdfImage.LoadTiff gets every page at its own size.
                         Using tif As Tiff = Tiff.Open(destTiff, "w")
-                            writeTiffPage(tif, bmp1, resolutionPDF)
+                            writeTiffPage(tif, bmpFirst, resolutionPDF)
 
                             ' PageCount is UInteger and page 0 is already written above, so a one-page
                             ' file runs this loop zero times. renderOptions is reused, so its size is
                             ' set again for every page because pages can differ in size.
-                            For pages As UInteger = 1 To pdfDoc.PageCount - 1
-                                Using pdfAddPage As PdfPage = pdfDoc.GetPage(pages)
+                            For pageIdx As UInteger = 1 To pdfDoc.PageCount - 1
+                                Using pdfAddPage As PdfPage = pdfDoc.GetPage(pageIdx)
                                     Using mstrm As MemoryStream = New MemoryStream()
                                         Using irasm As IRandomAccessStream = mstrm.AsRandomAccessStream()
                                             renderOptions.IsIgnoringHighContrast = True
@@ -1425,7 +1425,7 @@ Public Class FormMain
             ' Invariant relied on by every handler: _pageItem holds exactly one list per TIFF page
             ' and is indexed by NowPage - 1. clearPageItem empties it before each load, so the
             ' lists are never appended to an old set.
-            For pages As Integer = 0 To _infoImage.TotalPage - 1
+            For pageIdx As Integer = 0 To _infoImage.TotalPage - 1
                 Dim itemList As List(Of ItemData) = New List(Of ItemData)
                 _pageItem.Add(itemList)
             Next

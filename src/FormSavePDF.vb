@@ -129,7 +129,7 @@ Public Class FormSavePDF
 
                 InfoSec.IsExtractContent = chkExtractCont.Checked
 
-                InfoSec.IsAnntation = chkAnnotation.Checked
+                InfoSec.IsAnnotation = chkAnnotation.Checked
 
                 InfoSec.IsForms = chkForms.Checked
 

@@ -33,9 +33,9 @@ Public Class InfoCustomStamp
     ''' </summary>
     Public Sub LoadMem(mem As MemoryStream)
         Dim ic As New ImageConverter
-        Dim buf8(3) As Byte
-        mem.Read(buf8, 0, buf8.Length)
-        Dim len As Integer = BitConverter.ToInt32(buf8, 0)
+        Dim bufLen(3) As Byte
+        mem.Read(bufLen, 0, bufLen.Length)
+        Dim len As Integer = BitConverter.ToInt32(bufLen, 0)
         ' Fails with InvalidDataException on a negative length or one beyond the remaining
         ' bytes. A zero length gives an empty name.
         CheckLength(mem, len)
@@ -47,17 +47,17 @@ Public Class InfoCustomStamp
         mem.Read(buf, 0, buf.Length)
         Me.IsResize = BitConverter.ToBoolean(buf, 0)
 
-        ReDim buf8(3)
-        mem.Read(buf8, 0, buf8.Length)
-        len = BitConverter.ToInt32(buf8, 0)
+        ReDim bufLen(3)
+        mem.Read(bufLen, 0, bufLen.Length)
+        len = BitConverter.ToInt32(bufLen, 0)
         CheckLength(mem, len)
         ReDim buf(len - 1)
         mem.Read(buf, 0, buf.Length)
         Me.Bmp = ic.ConvertFrom(buf)
 
-        ReDim buf8(3)
-        mem.Read(buf8, 0, buf8.Length)
-        len = BitConverter.ToInt32(buf8, 0)
+        ReDim bufLen(3)
+        mem.Read(bufLen, 0, bufLen.Length)
+        len = BitConverter.ToInt32(bufLen, 0)
         CheckLength(mem, len)
         ' A zero length is the absent marker; SmallBmp is not touched.
         If len = 0 Then
@@ -84,30 +84,30 @@ Public Class InfoCustomStamp
 
         Using stLocal As New MemoryStream
             Dim buf As Byte() = System.Text.Encoding.UTF8.GetBytes(Me.StampName)
-            Dim buf8() As Byte = BitConverter.GetBytes(buf.Length)
-            stLocal.Write(buf8, 0, buf8.Length)
+            Dim bufLen() As Byte = BitConverter.GetBytes(buf.Length)
+            stLocal.Write(bufLen, 0, bufLen.Length)
             stLocal.Write(buf, 0, buf.Length)
-            Dim buf4() As Byte = BitConverter.GetBytes(Me.IsResize)
-            stLocal.Write(buf4, 0, buf4.Length)
+            Dim bufValue() As Byte = BitConverter.GetBytes(Me.IsResize)
+            stLocal.Write(bufValue, 0, bufValue.Length)
 
-            Dim buf2() As Byte = CType(ic.ConvertTo(Bmp, GetType(Byte())), Byte())
-            buf8 = BitConverter.GetBytes(buf2.Length)
-            stLocal.Write(buf8, 0, buf8.Length)
-            stLocal.Write(buf2, 0, buf2.Length)
+            Dim bufData() As Byte = CType(ic.ConvertTo(Bmp, GetType(Byte())), Byte())
+            bufLen = BitConverter.GetBytes(bufData.Length)
+            stLocal.Write(bufLen, 0, bufLen.Length)
+            stLocal.Write(bufData, 0, bufData.Length)
 
             If Me.SmallBmp IsNot Nothing Then
-                Dim buf3() As Byte = CType(ic.ConvertTo(Me.SmallBmp, GetType(Byte())), Byte())
-                buf8 = BitConverter.GetBytes(buf3.Length)
-                stLocal.Write(buf8, 0, buf8.Length)
-                stLocal.Write(buf3, 0, buf3.Length)
+                Dim bufSmall() As Byte = CType(ic.ConvertTo(Me.SmallBmp, GetType(Byte())), Byte())
+                bufLen = BitConverter.GetBytes(bufSmall.Length)
+                stLocal.Write(bufLen, 0, bufLen.Length)
+                stLocal.Write(bufSmall, 0, bufSmall.Length)
             Else
-                buf8 = BitConverter.GetBytes(0)
-                stLocal.Write(buf8, 0, buf8.Length)
+                bufLen = BitConverter.GetBytes(0)
+                stLocal.Write(bufLen, 0, bufLen.Length)
             End If
 
             ' The count covers only the record body, not this four-byte prefix.
-            buf8 = BitConverter.GetBytes(CInt(stLocal.Length))
-            mem.Write(buf8, 0, buf8.Length)
+            bufLen = BitConverter.GetBytes(CInt(stLocal.Length))
+            mem.Write(bufLen, 0, bufLen.Length)
             stLocal.WriteTo(mem)
         End Using
     End Sub

@@ -24,9 +24,9 @@ Public Class InfoNippuStamp
     ''' </summary>
     Public Sub LoadMem(mem As MemoryStream)
         Dim ic As New ImageConverter
-        Dim buf8(3) As Byte
-        mem.Read(buf8, 0, buf8.Length)
-        Dim len As Integer = BitConverter.ToInt32(buf8, 0)
+        Dim bufLen(3) As Byte
+        mem.Read(bufLen, 0, bufLen.Length)
+        Dim len As Integer = BitConverter.ToInt32(bufLen, 0)
         ' Stops on a negative or oversized length before allocating. A zero length yields an
         ' empty string.
         CheckLength(mem, len)
@@ -37,28 +37,28 @@ Public Class InfoNippuStamp
         ReDim buf(0)
         mem.Read(buf, 0, buf.Length)
         Me.IsResize = BitConverter.ToBoolean(buf, 0)
-        ReDim buf8(3)
-        mem.Read(buf8, 0, buf8.Length)
-        len = BitConverter.ToInt32(buf8, 0)
+        ReDim bufLen(3)
+        mem.Read(bufLen, 0, bufLen.Length)
+        len = BitConverter.ToInt32(bufLen, 0)
         CheckLength(mem, len)
         ReDim buf(len - 1)
         mem.Read(buf, 0, buf.Length)
         Me.UpperText = System.Text.Encoding.UTF8.GetString(buf)
-        ReDim buf8(3)
-        mem.Read(buf8, 0, buf8.Length)
-        len = BitConverter.ToInt32(buf8, 0)
+        ReDim bufLen(3)
+        mem.Read(bufLen, 0, bufLen.Length)
+        len = BitConverter.ToInt32(bufLen, 0)
         CheckLength(mem, len)
         ReDim buf(len - 1)
         mem.Read(buf, 0, buf.Length)
         Me.LowerText = System.Text.Encoding.UTF8.GetString(buf)
-        ReDim buf8(3)
-        mem.Read(buf8, 0, buf8.Length)
+        ReDim bufLen(3)
+        mem.Read(bufLen, 0, bufLen.Length)
         ' The date type is a fixed four-byte int32, not a length-prefixed field, so
         ' CheckLength does not apply. Values outside EnumDateType are kept as read.
-        Me.DateType = CType(BitConverter.ToInt32(buf8, 0), EnumDateType)
-        ReDim buf8(3)
-        mem.Read(buf8, 0, buf8.Length)
-        len = BitConverter.ToInt32(buf8, 0)
+        Me.DateType = CType(BitConverter.ToInt32(bufLen, 0), EnumDateType)
+        ReDim bufLen(3)
+        mem.Read(bufLen, 0, bufLen.Length)
+        len = BitConverter.ToInt32(bufLen, 0)
         CheckLength(mem, len)
         ' A zero length means no fixed date, and FixedDate keeps its current value.
         If len = 0 Then
@@ -68,16 +68,16 @@ Public Class InfoNippuStamp
             mem.Read(buf, 0, buf.Length)
             Me.FixedDate = System.Text.Encoding.UTF8.GetString(buf)
         End If
-        ReDim buf8(3)
-        mem.Read(buf8, 0, buf8.Length)
-        len = BitConverter.ToInt32(buf8, 0)
+        ReDim bufLen(3)
+        mem.Read(bufLen, 0, bufLen.Length)
+        len = BitConverter.ToInt32(bufLen, 0)
         CheckLength(mem, len)
         ReDim buf(len - 1)
         mem.Read(buf, 0, buf.Length)
         Me.Bmp = ic.ConvertFrom(buf)
-        ReDim buf8(3)
-        mem.Read(buf8, 0, buf8.Length)
-        len = BitConverter.ToInt32(buf8, 0)
+        ReDim bufLen(3)
+        mem.Read(bufLen, 0, bufLen.Length)
+        len = BitConverter.ToInt32(bufLen, 0)
         CheckLength(mem, len)
         ' A zero length means no small image, and SmallBmp stays unchanged.
         If len = 0 Then
@@ -104,59 +104,59 @@ Public Class InfoNippuStamp
 
         Using stLocal As New MemoryStream
             Dim buf As Byte() = System.Text.Encoding.UTF8.GetBytes(Me.StampName)
-            Dim buf8() As Byte = BitConverter.GetBytes(buf.Length)
-            stLocal.Write(buf8, 0, buf8.Length)
+            Dim bufLen() As Byte = BitConverter.GetBytes(buf.Length)
+            stLocal.Write(bufLen, 0, bufLen.Length)
             stLocal.Write(buf, 0, buf.Length)
-            Dim buf4() As Byte = BitConverter.GetBytes(Me.IsResize)
-            stLocal.Write(buf4, 0, buf4.Length)
+            Dim bufValue() As Byte = BitConverter.GetBytes(Me.IsResize)
+            stLocal.Write(bufValue, 0, bufValue.Length)
 
-            Dim buf2() As Byte = System.Text.Encoding.UTF8.GetBytes(Me.UpperText)
-            buf8 = BitConverter.GetBytes(buf2.Length)
-            stLocal.Write(buf8, 0, buf8.Length)
-            stLocal.Write(buf2, 0, buf2.Length)
+            Dim bufData() As Byte = System.Text.Encoding.UTF8.GetBytes(Me.UpperText)
+            bufLen = BitConverter.GetBytes(bufData.Length)
+            stLocal.Write(bufLen, 0, bufLen.Length)
+            stLocal.Write(bufData, 0, bufData.Length)
 
-            buf2 = System.Text.Encoding.UTF8.GetBytes(Me.LowerText)
-            buf8 = BitConverter.GetBytes(buf2.Length)
-            stLocal.Write(buf8, 0, buf8.Length)
-            stLocal.Write(buf2, 0, buf2.Length)
+            bufData = System.Text.Encoding.UTF8.GetBytes(Me.LowerText)
+            bufLen = BitConverter.GetBytes(bufData.Length)
+            stLocal.Write(bufLen, 0, bufLen.Length)
+            stLocal.Write(bufData, 0, bufData.Length)
 
             ' The enum is written as a four-byte int32 so the reader can take a fixed width.
-            buf4 = BitConverter.GetBytes(CInt(Me.DateType))
-            stLocal.Write(buf4, 0, buf4.Length)
+            bufValue = BitConverter.GetBytes(CInt(Me.DateType))
+            stLocal.Write(bufValue, 0, bufValue.Length)
 
             ' Null and empty are both written as length 0, so either loads back as the field's
             ' existing value.
             If Not String.IsNullOrEmpty(Me.FixedDate) Then
-                buf2 = System.Text.Encoding.UTF8.GetBytes(Me.FixedDate)
-                buf8 = BitConverter.GetBytes(buf2.Length)
-                stLocal.Write(buf8, 0, buf8.Length)
-                stLocal.Write(buf2, 0, buf2.Length)
+                bufData = System.Text.Encoding.UTF8.GetBytes(Me.FixedDate)
+                bufLen = BitConverter.GetBytes(bufData.Length)
+                stLocal.Write(bufLen, 0, bufLen.Length)
+                stLocal.Write(bufData, 0, bufData.Length)
             Else
-                buf8 = BitConverter.GetBytes(0)
-                stLocal.Write(buf8, 0, buf8.Length)
+                bufLen = BitConverter.GetBytes(0)
+                stLocal.Write(bufLen, 0, bufLen.Length)
             End If
 
             ' Bmp is written unconditionally; only the small image and the fixed date have an
             ' absent marker.
-            buf2 = CType(ic.ConvertTo(Bmp, GetType(Byte())), Byte())
-            buf8 = BitConverter.GetBytes(buf2.Length)
-            stLocal.Write(buf8, 0, buf8.Length)
-            stLocal.Write(buf2, 0, buf2.Length)
+            bufData = CType(ic.ConvertTo(Bmp, GetType(Byte())), Byte())
+            bufLen = BitConverter.GetBytes(bufData.Length)
+            stLocal.Write(bufLen, 0, bufLen.Length)
+            stLocal.Write(bufData, 0, bufData.Length)
 
             If Me.SmallBmp IsNot Nothing Then
-                Dim buf3() As Byte = CType(ic.ConvertTo(Me.SmallBmp, GetType(Byte())), Byte())
-                buf8 = BitConverter.GetBytes(buf3.Length)
-                stLocal.Write(buf8, 0, buf8.Length)
-                stLocal.Write(buf3, 0, buf3.Length)
+                Dim bufSmall() As Byte = CType(ic.ConvertTo(Me.SmallBmp, GetType(Byte())), Byte())
+                bufLen = BitConverter.GetBytes(bufSmall.Length)
+                stLocal.Write(bufLen, 0, bufLen.Length)
+                stLocal.Write(bufSmall, 0, bufSmall.Length)
             Else
-                buf8 = BitConverter.GetBytes(0)
-                stLocal.Write(buf8, 0, buf8.Length)
+                bufLen = BitConverter.GetBytes(0)
+                stLocal.Write(bufLen, 0, bufLen.Length)
             End If
 
             ' The prefix excludes its own four bytes. A reader uses it to skip or bound the
             ' whole record.
-            buf8 = BitConverter.GetBytes(CInt(stLocal.Length))
-            mem.Write(buf8, 0, buf8.Length)
+            bufLen = BitConverter.GetBytes(CInt(stLocal.Length))
+            mem.Write(bufLen, 0, bufLen.Length)
             stLocal.WriteTo(mem)
         End Using
     End Sub

@@ -9,7 +9,7 @@ Public Class InfoPDFSecurity
     Public IsPrint As Boolean = False
     Public IsModifyDoc As Boolean = False
     Public IsExtractContent As Boolean = False
-    Public IsAnntation As Boolean = False
+    Public IsAnnotation As Boolean = False
     Public IsForms As Boolean = False
     Public IsAccessibility As Boolean = False
     Public IsAssemble As Boolean = False

@@ -41,16 +41,16 @@ Public MustInherit Class ItemData
 
     ''' <summary>
     ''' Scales proportionally from the dragged corner while the opposite corner stays fixed. The
-    ''' axis with the larger drag sets the ratio, and that side is kept at least cCosSize (15).
+    ''' axis with the larger drag sets the ratio, and that side is kept at least cMinSize (15).
     ''' Example for RB: width 100, x=+20, y=+5 gives ratio 1.2, so 100x50 becomes 120x60. A zero
     ''' display width or height makes the ratio infinite or NaN, and CInt then throws.
     ''' </summary>
-    Public Sub SetScalingDisplay(x As Integer, y As Integer, encType As EnumDraggingPos)
+    Public Sub SetScalingDisplay(x As Integer, y As Integer, dragPos As EnumDraggingPos)
         Dim absX As Integer = Math.Abs(x)
         Dim absY As Integer = Math.Abs(y)
-        Dim cCosSize As Integer = 15
+        Dim cMinSize As Integer = 15
 
-        Select Case encType
+        Select Case dragPos
             Case EnumDraggingPos.LT
                 Dim dblRate As Double = 0
                 ' The bottom-right corner is the anchor for a top-left drag.
@@ -58,16 +58,16 @@ Public MustInherit Class ItemData
                 If absX >= absY Then
                     Dim tmpWidth As Integer = 0
                     ' Dragging the left edge right (positive x) narrows the item.
-                    If (Me.SzDisplay.Width - x) < cCosSize Then
-                        tmpWidth = cCosSize
+                    If (Me.SzDisplay.Width - x) < cMinSize Then
+                        tmpWidth = cMinSize
                     Else
                         tmpWidth = Me.SzDisplay.Width - x
                     End If
                     dblRate = tmpWidth / Me.SzDisplay.Width
                 Else
                     Dim tmpHeight As Integer = 0
-                    If (Me.SzDisplay.Height - y) < cCosSize Then
-                        tmpHeight = cCosSize
+                    If (Me.SzDisplay.Height - y) < cMinSize Then
+                        tmpHeight = cMinSize
                     Else
                         tmpHeight = Me.SzDisplay.Height - y
                     End If
@@ -83,16 +83,16 @@ Public MustInherit Class ItemData
                 Dim pos As Point = New Point(Me.PosDisplay.X, Me.PosDisplay.Y + Me.SzDisplay.Height)
                 If absX >= absY Then
                     Dim tmpWidth As Integer = 0
-                    If (Me.SzDisplay.Width + x) < cCosSize Then
-                        tmpWidth = cCosSize
+                    If (Me.SzDisplay.Width + x) < cMinSize Then
+                        tmpWidth = cMinSize
                     Else
                         tmpWidth = Me.SzDisplay.Width + x
                     End If
                     dblRate = tmpWidth / Me.SzDisplay.Width
                 Else
                     Dim tmpHeight As Integer = 0
-                    If (Me.SzDisplay.Height - y) < cCosSize Then
-                        tmpHeight = cCosSize
+                    If (Me.SzDisplay.Height - y) < cMinSize Then
+                        tmpHeight = cMinSize
                     Else
                         tmpHeight = Me.SzDisplay.Height - y
                     End If
@@ -107,16 +107,16 @@ Public MustInherit Class ItemData
                 Dim pos As Point = New Point(Me.PosDisplay.X + Me.SzDisplay.Width, Me.PosDisplay.Y)
                 If absX >= absY Then
                     Dim tmpWidth As Integer = 0
-                    If (Me.SzDisplay.Width - x) < cCosSize Then
-                        tmpWidth = cCosSize
+                    If (Me.SzDisplay.Width - x) < cMinSize Then
+                        tmpWidth = cMinSize
                     Else
                         tmpWidth = Me.SzDisplay.Width - x
                     End If
                     dblRate = tmpWidth / Me.SzDisplay.Width
                 Else
                     Dim tmpHeight As Integer = 0
-                    If (Me.SzDisplay.Height + y) < cCosSize Then
-                        tmpHeight = cCosSize
+                    If (Me.SzDisplay.Height + y) < cMinSize Then
+                        tmpHeight = cMinSize
                     Else
                         tmpHeight = Me.SzDisplay.Height + y
                     End If
@@ -128,17 +128,17 @@ Public MustInherit Class ItemData
             Case EnumDraggingPos.RB
                 Dim dblRate As Double = 0
                 If absX >= absY Then
-                    Dim tmpWidth As Integer = cCosSize
-                    If (Me.SzDisplay.Width + x) < cCosSize Then
-                        tmpWidth = cCosSize
+                    Dim tmpWidth As Integer = cMinSize
+                    If (Me.SzDisplay.Width + x) < cMinSize Then
+                        tmpWidth = cMinSize
                     Else
                         tmpWidth = Me.SzDisplay.Width + x
                     End If
                     dblRate = tmpWidth / Me.SzDisplay.Width
                 Else
                     Dim tmpHeight As Integer = 0
-                    If (Me.SzDisplay.Height + y) < cCosSize Then
-                        tmpHeight = cCosSize
+                    If (Me.SzDisplay.Height + y) < cMinSize Then
+                        tmpHeight = cMinSize
                     Else
                         tmpHeight = Me.SzDisplay.Height + y
                     End If

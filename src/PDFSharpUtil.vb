@@ -74,7 +74,7 @@ Public Class PDFSharpUtil
             outPdf.SecurityHandler.SetEncryption(PdfDefaultEncryption.V2With128Bits)
             setting.UserPassword = infoSec.UserPassword
             setting.OwnerPassword = infoSec.OwnerPassword
-            setting.PermitAnnotations = infoSec.IsAnntation
+            setting.PermitAnnotations = infoSec.IsAnnotation
             setting.PermitExtractContent = infoSec.IsExtractContent
             setting.PermitFormsFill = infoSec.IsForms
             setting.PermitFullQualityPrint = infoSec.IsFullQualityPrint
@@ -117,12 +117,12 @@ Public Class PDFSharpUtil
                     gfx.DrawImage(xImg, New XRect(src.X, src.Y, src.Width, src.Height))
                     xImg.Dispose()
                 Case EnumItemType.Text
-                    Dim textImage As TextItemData = itemData
+                    Dim itemText As TextItemData = itemData
                     ' Unrotated text is drawn as PDF text. Rotated text cannot be turned here, so
                     ' it is rendered to a bitmap and rotated like an image.
                     If flipType = RotateFlipType.RotateNoneFlipNone Then
                         Dim style As XFontStyleEx = 0
-                        Select Case textImage.FontStyle
+                        Select Case itemText.FontStyle
                             Case EnumFontStyle.Normal
                                 style = XFontStyleEx.Regular
                             Case EnumFontStyle.Bold
@@ -132,10 +132,10 @@ Public Class PDFSharpUtil
                             Case EnumFontStyle.BoldItalic
                                 style = XFontStyleEx.Italic Or XFontStyleEx.Bold
                         End Select
-                        If textImage.UnderLine Then
+                        If itemText.UnderLine Then
                             style = style Or XFontStyleEx.Underline
                         End If
-                        Dim xf As XFont = New XFont(textImage.FontFamily, textImage.FontSize, style)
+                        Dim xf As XFont = New XFont(itemText.FontFamily, itemText.FontSize, style)
                         ' Screen pixels become points by dividing by WinResolution /
                         ' PT_RESOLUTION. With a ratio of 2, a 100 px offset becomes 50.
                         Dim xptX As Integer = CInt(itemData.PosLifeSize.X / (SystemUtil.WinResolution() / InfoPdfImage.PT_RESOLUTION))
@@ -144,20 +144,20 @@ Public Class PDFSharpUtil
                         Dim xptH As Integer = CInt(itemData.SzLifeSize.Height / (SystemUtil.WinResolution() / InfoPdfImage.PT_RESOLUTION))
                         Dim rect As New XRect(xptX, xptY, xptW, xptH)
                         Dim format As XStringFormat = XStringFormats.CenterLeft
-                        Select Case textImage.TextAlign
+                        Select Case itemText.TextAlign
                             Case EnumTextAlign.Center
                                 format = XStringFormats.Center
                             Case EnumTextAlign.Right
                                 format = XStringFormats.CenterRight
                         End Select
-                        gfx.DrawString(textImage.Text, xf, New XSolidBrush(XColor.FromArgb(textImage.TextColor.ToArgb())), rect, format)
+                        gfx.DrawString(itemText.Text, xf, New XSolidBrush(XColor.FromArgb(itemText.TextColor.ToArgb())), rect, format)
                     Else
                         Dim bmpText As System.Drawing.Bitmap = New Bitmap(itemData.SzLifeSize.Width, itemData.SzLifeSize.Height)
                         Dim gText As System.Drawing.Graphics = Graphics.FromImage(bmpText)
                         Dim rectDest As Rectangle = New Rectangle(0, 0, bmpText.Width, bmpText.Height)
                         gText.FillRectangle(Brushes.White, rectDest)
                         Dim style As FontStyle = FontStyle.Regular
-                        Select Case textImage.FontStyle
+                        Select Case itemText.FontStyle
                             Case EnumFontStyle.Normal
                                 style = FontStyle.Regular
                             Case EnumFontStyle.Bold
@@ -167,26 +167,26 @@ Public Class PDFSharpUtil
                             Case EnumFontStyle.BoldItalic
                                 style = FontStyle.Bold Or FontStyle.Italic
                         End Select
-                        If textImage.UnderLine Then
+                        If itemText.UnderLine Then
                             style = style Or FontStyle.Underline
                         End If
                         ' A font from the private collection is preferred. Otherwise the installed
                         ' font with the same name is used.
-                        Dim ff As FontFamily = GetFontFamily(pfc, textImage.FontFamily)
+                        Dim ff As FontFamily = GetFontFamily(pfc, itemText.FontFamily)
                         Dim f As Font = Nothing
                         If Not ff Is Nothing Then
-                            f = New Font(ff, textImage.FontSize, style)
+                            f = New Font(ff, itemText.FontSize, style)
                         Else
-                            f = New Font(textImage.FontFamily, textImage.FontSize, style)
+                            f = New Font(itemText.FontFamily, itemText.FontSize, style)
                         End If
                         Dim flags As TextFormatFlags = TextFormatFlags.Default
-                        Select Case textImage.TextAlign
+                        Select Case itemText.TextAlign
                             Case EnumTextAlign.Center
                                 flags = TextFormatFlags.HorizontalCenter
                             Case EnumTextAlign.Right
                                 flags = TextFormatFlags.Right
                         End Select
-                        TextRenderer.DrawText(gText, textImage.Text, f, rectDest, textImage.TextColor, Color.White, flags Or TextFormatFlags.VerticalCenter)
+                        TextRenderer.DrawText(gText, itemText.Text, f, rectDest, itemText.TextColor, Color.White, flags Or TextFormatFlags.VerticalCenter)
                         f.Dispose()
                         gText.Dispose()
 
@@ -266,28 +266,28 @@ Public Class PDFSharpUtil
         g.DrawImage(infoPdf.Img, 0, 0, bmp.Width, bmp.Height)
         ' Scales screen pixels to image pixels. A 192 dpi image on a 96 dpi screen gives 2, so a
         ' 100 px offset becomes 200.
-        Dim dbR As Double = infoPdf.Img.VerticalResolution / SystemUtil.WinResolution
-        Dim dbR2 As Double = infoPdf.Img.HorizontalResolution / SystemUtil.WinResolution
+        Dim dbRY As Double = infoPdf.Img.VerticalResolution / SystemUtil.WinResolution
+        Dim dbRX As Double = infoPdf.Img.HorizontalResolution / SystemUtil.WinResolution
         ' Font sizes are also scaled by the screen resolution relative to 96 dpi.
         Dim dblDpi As Double = SystemUtil.WinResolution() / 96
         If Not infoLic.IsLicense Then
-            Dim pos As Point = New Point(CInt(itemLic.PosLifeSize.X * dbR2), CInt(itemLic.PosLifeSize.Y * dbR))
-            Dim sz As Size = New Size(CInt(itemLic.SzLifeSize.Width * dbR2), CInt(itemLic.SzLifeSize.Height * dbR))
+            Dim pos As Point = New Point(CInt(itemLic.PosLifeSize.X * dbRX), CInt(itemLic.PosLifeSize.Y * dbRY))
+            Dim sz As Size = New Size(CInt(itemLic.SzLifeSize.Width * dbRX), CInt(itemLic.SzLifeSize.Height * dbRY))
             Dim rect As Rectangle = New Rectangle(pos, sz)
             g.DrawImage(itemLic.Bmp, rect)
         End If
         For Each itemData As ItemData In listItem
-            Dim pos As Point = New Point(CInt(itemData.PosLifeSize.X * dbR2), CInt(itemData.PosLifeSize.Y * dbR))
-            Dim sz As Size = New Size(CInt(itemData.SzLifeSize.Width * dbR2), CInt(itemData.SzLifeSize.Height * dbR))
+            Dim pos As Point = New Point(CInt(itemData.PosLifeSize.X * dbRX), CInt(itemData.PosLifeSize.Y * dbRY))
+            Dim sz As Size = New Size(CInt(itemData.SzLifeSize.Width * dbRX), CInt(itemData.SzLifeSize.Height * dbRY))
             Dim rect As Rectangle = New Rectangle(pos, sz)
             Select Case itemData.ItemType
                 Case EnumItemType.Stamp, EnumItemType.Nippu
                     Dim itemImage As ImageItemData = itemData
                     g.DrawImage(itemImage.Bmp, rect)
                 Case EnumItemType.Text
-                    Dim itemImage As TextItemData = itemData
+                    Dim itemText As TextItemData = itemData
                     Dim style As FontStyle = FontStyle.Regular
-                    Select Case itemImage.FontStyle
+                    Select Case itemText.FontStyle
                         Case EnumFontStyle.Normal
                             style = FontStyle.Regular
                         Case EnumFontStyle.Bold
@@ -297,20 +297,20 @@ Public Class PDFSharpUtil
                         Case EnumFontStyle.BoldItalic
                             style = FontStyle.Bold Or FontStyle.Italic
                     End Select
-                    If itemImage.UnderLine Then
+                    If itemText.UnderLine Then
                         style = style Or FontStyle.Underline
                     End If
 
-                    Dim ff As FontFamily = GetFontFamily(pfc, itemImage.FontFamily)
+                    Dim ff As FontFamily = GetFontFamily(pfc, itemText.FontFamily)
                     Dim f As Font = Nothing
                     If Not ff Is Nothing Then
-                        f = New Font(ff, CSng(itemImage.FontSize * dbR * dblDpi), style)
+                        f = New Font(ff, CSng(itemText.FontSize * dbRY * dblDpi), style)
                     Else
-                        f = New Font(itemImage.FontFamily, CSng(itemImage.FontSize * dbR * dblDpi), style)
+                        f = New Font(itemText.FontFamily, CSng(itemText.FontSize * dbRY * dblDpi), style)
                     End If
 
                     Dim flags As TextFormatFlags = TextFormatFlags.Default
-                    Select Case itemImage.TextAlign
+                    Select Case itemText.TextAlign
                         Case EnumTextAlign.Left
                             flags = TextFormatFlags.Default
                         Case EnumTextAlign.Center
@@ -319,7 +319,7 @@ Public Class PDFSharpUtil
                             flags = TextFormatFlags.Right
                     End Select
                     flags = flags Or TextFormatFlags.VerticalCenter
-                    TextRenderer.DrawText(g, itemImage.Text, f, rect, itemImage.TextColor, flags)
+                    TextRenderer.DrawText(g, itemText.Text, f, rect, itemText.TextColor, flags)
                     f.Dispose()
             End Select
         Next
