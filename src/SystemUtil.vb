@@ -38,12 +38,12 @@ Public Class SystemUtil
     ''' a backslash.
     ''' </summary>
     Private Shared Function GetOutputFolder() As String
-        Dim strRet As String = ""
+        Dim productName As String = ""
         'Local Application Dataへのパスを取得する
         Dim local As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData)
         'プロダクト名
-        strRet = My.Application.Info.AssemblyName
-        local &= "\" & strRet & "\"
+        productName = My.Application.Info.AssemblyName
+        local &= "\" & productName & "\"
 
         'もしなければ作成する
         If Not System.IO.Directory.Exists(local) Then
