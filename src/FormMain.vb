@@ -1201,8 +1201,8 @@ Public Class FormMain
             itemNippu.ResolutionY = itemNippu.Bmp.VerticalResolution
             itemNippu.Width = itemNippu.Bmp.Width
             itemNippu.Height = itemNippu.Bmp.Height
-            itemNippu.RateX = 96 / itemNippu.ResolutionX
-            itemNippu.RateY = 96 / itemNippu.ResolutionY
+            itemNippu.RateX = SystemUtil.WinResolution() / itemNippu.ResolutionX
+            itemNippu.RateY = SystemUtil.WinResolution() / itemNippu.ResolutionY
             item.SzLifeSize = New Size(itemNippu.Width * itemNippu.RateX, itemNippu.Height * itemNippu.RateY)
             item.SzDisplay = New Size(item.SzLifeSize.Width * _dispRate, item.SzLifeSize.Height * _dispRate)
             Dim afterRect As Rectangle = New Rectangle(item.PosDisplay, item.SzDisplay)

@@ -75,6 +75,7 @@ Public Class PDFSharpUtil
             setting.UserPassword = infoSec.UserPassword
             setting.OwnerPassword = infoSec.OwnerPassword
             setting.PermitAnnotations = infoSec.IsAnnotation
+            setting.PermitAssembleDocument = infoSec.IsAssemble
             setting.PermitExtractContent = infoSec.IsExtractContent
             setting.PermitFormsFill = infoSec.IsForms
             setting.PermitFullQualityPrint = infoSec.IsFullQualityPrint

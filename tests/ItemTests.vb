@@ -12,6 +12,7 @@ Public Class ItemTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         frm.Dispose()
+        InsOperatingEnv.GetInstance().Resolution = 96
     End Sub
 
     Private Function Items() As List(Of ItemData)
@@ -145,10 +146,13 @@ Public Class ItemTests
 
     <Fact>
     Public Sub ContextMenuCopiesDeletesAndEditsProperties()
+        ' Display scale 125: the date stamp keeps the size it was placed at through its properties.
+        InsOperatingEnv.GetInstance().Resolution = 110
         Pick("社外秘")
         Press(10, 10)
         Pick("日付印")
         Press(300, 300)
+        Dim placed As Size = Items()(1).SzLifeSize
         Dim menu As ContextMenuStrip = Priv(frm, "menustrip_Item")
         Press(20, 20, MouseButtons.Right)
         Assert.False(CType(Priv(frm, "menuitem_Prop"), ToolStripMenuItem).Enabled)
@@ -173,6 +177,7 @@ Public Class ItemTests
         Dim nippu As NippuItemData = Items()(1)
         Assert.Equal({"経理", "2024/03/09"}, {nippu.UpperText, nippu.FixedDate})
         Assert.Equal(EnumDateType.Fixed, nippu.DateKind)
+        Assert.Equal(placed, nippu.SzLifeSize)
 
         Answer("FormNippuData", Sub(f)
                                     CType(Priv(f, "radioSystem"), RadioButton).Checked = True

@@ -137,6 +137,9 @@ Public Class SaveTests
         Dim text As String = Info(dest, "user")
         Assert.Contains("print:yes", text)
         Assert.Contains("copy:no", text)
+        Using doc As PdfSharp.Pdf.PdfDocument = PdfSharp.Pdf.IO.PdfReader.Open(dest, "owner", PdfSharp.Pdf.IO.PdfDocumentOpenMode.Import)
+            Assert.False(doc.SecuritySettings.PermitAssembleDocument)
+        End Using
         Assert.True(IsRed(Render(dest, 1, "user").GetPixel(220, 145)))
         Assert.Equal("", Info(dest, "bad"))
     End Sub
